@@ -94,7 +94,7 @@ Public Class myMsgBox
     ''' </summary>
     Private Shared Function ShowBox(text As String, textFont As Font, title As String, captions() As String, numbered As Boolean,
                                     focused As DefaultButton, image As Image, checkText As String, ByRef checked As Boolean) As DialogResult
-        Const margin As Integer = 12
+        Const margin As Integer = 12, buttonHeight As Integer = 23, gap As Integer = 6
         Using box As New Form With {.Text = title, .FormBorderStyle = FormBorderStyle.FixedDialog, .MaximizeBox = False, .MinimizeBox = False,
                                     .ShowInTaskbar = False, .StartPosition = FormStartPosition.CenterScreen}
             Dim left As Integer = margin
@@ -109,7 +109,7 @@ Public Class myMsgBox
             AddHandler page.Paint, Sub(sender, e) TextRenderer.DrawText(e.Graphics, page.Text, page.Font, page.AutoScrollPosition, page.ForeColor)
             Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
             Dim chrome As Size = box.Size - box.ClientSize
-            Dim room As New Size(area.Width - chrome.Width - left - margin, area.Height - chrome.Height - 3 * margin - 23)
+            Dim room As New Size(area.Width - chrome.Width - left - margin, area.Height - chrome.Height - 3 * margin - buttonHeight)
             Dim needed As Size = TextRenderer.MeasureText(text, page.Font)
             page.AutoScrollMinSize = needed
             If needed.Width > room.Width OrElse needed.Height > room.Height Then
@@ -128,15 +128,15 @@ Public Class myMsgBox
 
             Dim choices As New List(Of Button)
             For i As Integer = 0 To captions.Length - 1
-                choices.Add(New Button With {.Text = captions(i), .Size = New Size(Math.Max(75, TextRenderer.MeasureText(captions(i), box.Font).Width + 16), 23),
+                choices.Add(New Button With {.Text = captions(i), .Size = New Size(Math.Max(75, TextRenderer.MeasureText(captions(i), box.Font).Width + 16), buttonHeight),
                                              .DialogResult = If(numbered, CType(i + 1, DialogResult), [Enum].Parse(GetType(DialogResult), captions(i)))})
             Next
-            Dim rowWidth As Integer = choices.Sum(Function(b) b.Width + 6) - 6
-            box.ClientSize = New Size(Math.Max(page.Right, rowLeft + rowWidth) + margin, row + 23 + margin)
+            Dim rowWidth As Integer = choices.Sum(Function(b) b.Width + gap) - gap
+            box.ClientSize = New Size(Math.Max(page.Right, rowLeft + rowWidth) + margin, row + buttonHeight + margin)
             Dim x As Integer = box.ClientSize.Width - margin - rowWidth
             For Each choice As Button In choices
                 choice.Location = New Point(x, row)
-                x += choice.Width + 6
+                x += choice.Width + gap
             Next
             box.Controls.AddRange(choices.ToArray)
             box.AcceptButton = choices(focused)
