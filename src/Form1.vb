@@ -54,6 +54,7 @@ Public Class Form1
         Dim myFont As New Drawing.Font("Times New Roman", 16, FontStyle.Bold Or FontStyle.Italic)
         Dim result As Windows.Forms.DialogResult
         result = myMsgBox.Show("Test Yes No button with Times New Roman bold.", myFont, "Font test", myMsgBox.Buttons.YesNo, myMsgBox.DefaultButton.Button1, myMsgBox.Icon.Exclamation)
+        myFont.Dispose()
         ' ToString gives the member name, for example Yes or No.
         myMsgBox.Show("result= Click on  ''" & result.ToString & "''  button")
     End Sub
@@ -71,6 +72,7 @@ Public Class Form1
         Dim myFont As New Drawing.Font("Times New Roman", 12, FontStyle.Bold Or FontStyle.Underline)
         Dim result As Windows.Forms.DialogResult
         result = myMsgBox.Show("Test 3 custom button with Times New Roman bold underline.", myFont, "try me !", myMsgBox.CustomButtons.Button3, "Click 1", "Click 2", "Click 3", myMsgBox.DefaultButton.Button3, myMsgBox.Icon.Question2)
+        myFont.Dispose()
 
         ' Only results 1 to 3 are handled. Any other result shows no second box.
         Select Case CShort(result)

@@ -144,6 +144,7 @@ Public Class myMsgBox
 
             Dim result As DialogResult = box.ShowDialog()
             checked = check.Checked
+            If image IsNot Nothing Then image.Dispose()
             Return result
         End Using
     End Function

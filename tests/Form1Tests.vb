@@ -68,10 +68,18 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Button6_ShowsTheTextInTheFontAndEchoesTheAnswer()
-        Dim fonts As New List(Of Font)
-        Assert.Equal("result= Click on  ''No''  button", Click(6, {"No", "OK"}, Sub(box) fonts.Add(box.Controls.OfType(Of Panel)().Single().Font))(1))
+        Dim fonts As New List(Of Font), images As New List(Of Image)
+        Dim look As Action(Of Form) =
+            Sub(box)
+                fonts.Add(box.Controls.OfType(Of Panel)().Single().Font)
+                images.AddRange(box.Controls.OfType(Of PictureBox)().Select(Function(p) p.Image))
+            End Sub
+        Assert.Equal("result= Click on  ''No''  button", Click(6, {"No", "OK"}, look)(1))
         Assert.Equal({16.0F, 8.25F}, fonts.Select(Function(f) f.Size))
         Assert.Equal(FontStyle.Bold Or FontStyle.Italic, fonts(0).Style)
+        ' The font and the icon are released once the box is closed.
+        Assert.Throws(Of ArgumentException)(Function() fonts(0).GetHeight())
+        Assert.Throws(Of ArgumentException)(Function() images.Single().Width)
     End Sub
 
     <Fact>
@@ -81,7 +89,9 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub Button8_EchoesTheNumberOfTheCustomButton()
-        Assert.Equal("result= Click Button 3", Click(8, {"Click 3", "OK"})(1))
+        Dim fonts As New List(Of Font)
+        Assert.Equal("result= Click Button 3", Click(8, {"Click 3", "OK"}, Sub(box) fonts.Add(box.Controls.OfType(Of Panel)().Single().Font))(1))
+        Assert.Throws(Of ArgumentException)(Function() fonts(0).GetHeight()) ' released once the box is closed
     End Sub
 
     <Fact>
